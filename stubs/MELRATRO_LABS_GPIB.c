@@ -119,6 +119,23 @@ static unsigned char status(struct dmm *d)
     return (d->out[0] ? 0x10 : 0) | (d->errors ? 0x04 : 0) | ((d->esr & d->ese) ? 0x20 : 0);
 }
 
+static void queue_error(struct dmm *d, int code)
+{
+    if (d->errors < ERRORS)
+        d->error[d->errors++] = code;
+    d->esr |= code <= -200 ? 0x10 : 0x20; /* execution error, else command error */
+}
+
+static void fetch(struct dmm *d)
+{
+    if (d->has_reading)
+        snprintf(d->out, sizeof d->out, "%+.8E", d->reading);
+    else if (d->measuring)
+        d->answer = 1;
+    else
+        queue_error(d, -230);
+}
+
 /* Ends a measurement whose time is up, then requests service when a bit that *SRE enables has
  * become set, until the request is polled or its cause is cleared. */
 static void refresh(struct dmm *d)
@@ -132,7 +149,7 @@ static void refresh(struct dmm *d)
         if (d->opc)
             d->esr |= 1;
         if (d->answer == 1)
-            snprintf(d->out, sizeof d->out, "%+.8E", d->reading);
+            fetch(d);
         else if (d->answer == 2)
             strcpy(d->out, "1");
         d->opc = d->answer = 0;
@@ -158,13 +175,6 @@ static struct dmm *listener(unsigned char address)
     return &bus->dmm[address];
 }
 
-static void queue_error(struct dmm *d, int code)
-{
-    if (d->errors < ERRORS)
-        d->error[d->errors++] = code;
-    d->esr |= code <= -200 ? 0x10 : 0x20; /* execution error, else command error */
-}
-
 static void start(struct dmm *d)
 {
     const char *volts = getenv("GPIB_STUB_VOLTS");
@@ -186,16 +196,6 @@ static void initiate(struct dmm *d)
     d->measuring = 1;
     if (!d->bus_trigger)
         start(d);
-}
-
-static void fetch(struct dmm *d)
-{
-    if (d->has_reading)
-        snprintf(d->out, sizeof d->out, "%+.8E", d->reading);
-    else if (d->measuring)
-        d->answer = 1;
-    else
-        queue_error(d, -230);
 }
 
 /* Whether text names pattern, case-insensitive, each node in its short form (the pattern's
