@@ -49,6 +49,10 @@ namespace Gpib.Tests
         public void Dispose()
         {
             if (form != null) form.Close();
+            // Mono's finalizer thread frees leftover Graphics through libgdiplus, which is not safe
+            // while another thread draws; run those finalizers now, while no test is drawing.
+            GC.Collect();
+            GC.WaitForPendingFinalizers();
             DORVORIA.gpib.close_connection();
             buses.ForEach(File.Delete);
         }
