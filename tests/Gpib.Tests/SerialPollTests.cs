@@ -30,6 +30,25 @@ namespace Gpib.Tests
 
             Assert.Equal("earlier\r\nSerial Byte= 96; device service request= True\r\n", Get<TextBox>("pollResults").Text);
             Assert.False(Get<Timer>("timer").Enabled);
+
+            // The poll took the request, so the next tick shows a message, with the timer stopped.
+            bool? enabled_during_message = null;
+            var closer = new Timer { Interval = 100 };
+            closer.Tick += (sender, e) =>
+            {
+                foreach (Form open in Application.OpenForms)
+                    if (open != form)
+                    {
+                        enabled_during_message = Get<Timer>("timer").Enabled;
+                        open.Close();
+                        break;
+                    }
+            };
+            Click("pollButton");
+            closer.Start();
+            Call("gpib_timer_Tick");
+            closer.Dispose();
+            Assert.False(enabled_during_message);
         }
     }
 }

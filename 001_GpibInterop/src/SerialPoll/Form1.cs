@@ -47,6 +47,9 @@ namespace SerialPoll
          byte sb, address;
          bool ask_result;
          
+         // Stopped first, on both branches, so no further tick runs while a message box is open.
+         timer.Enabled = false;
+
          // Only the instrument at bus address 22 is polled.
          address = 22;
 
@@ -67,11 +70,6 @@ namespace SerialPoll
             this.pollResults.Text = pollResults.Text + "Serial Byte= " +  sb.ToString("D") + "; device service request= " + ask_result.ToString() + "\r\n";
          } else
             MessageBox.Show( "No SRQ asserted" );
-
-
-         // Reached on both branches, so a tick with no SRQ also stops the timer.
-         timer.Enabled = false;
-         
       }
 
 
