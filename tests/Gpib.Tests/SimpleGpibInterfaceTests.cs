@@ -218,11 +218,15 @@ namespace Gpib.Tests
         }
 
         [Fact]
-        public void An_address_with_no_listener_shows_the_error()
+        public void An_address_with_no_listener_or_no_number_shows_the_error()
         {
             Show("31", "*IDN?");
             Click("bt_query");
             Assert.Equal("no listener at address 31", Result);
+
+            Get<ComboBox>("cb_address").Text = "x";
+            Click("bt_write");
+            Assert.Equal("invalid address", Result);
         }
     }
 }

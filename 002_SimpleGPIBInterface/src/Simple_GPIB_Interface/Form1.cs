@@ -73,9 +73,9 @@ namespace Simple_GPIB_Interface
             byte address;
 
             cmd=cb_command.Text;
-            // The address box is editable; text that isn't a whole number from 0 to 255 makes
-            // Convert.ToByte throw.
-            address=Convert.ToByte(cb_address.Text);
+            // The address box is editable; text that isn't a whole number from 0 to 255 is shown
+            // as an invalid address, and nothing is sent.
+            if (!byte.TryParse(cb_address.Text,out address)) { tb_result.Text="invalid address"; return; }
             tb_result.Text="";
             gpib.write(address,cmd);
             // Shows the library's description after every write, whether or not the error flag is
@@ -95,7 +95,7 @@ namespace Simple_GPIB_Interface
             string result;
             byte address;
 
-            address=Convert.ToByte(cb_address.Text);
+            if (!byte.TryParse(cb_address.Text,out address)) { tb_result.Text="invalid address"; return; }
             tb_result.Text="";
             result=gpib.read(address);
             // Failures come through the error flag, not the returned string, so check it before
@@ -111,7 +111,7 @@ namespace Simple_GPIB_Interface
             tb_result.Text="";
             string result;
             byte address;
-            address=Convert.ToByte(cb_address.Text);
+            if (!byte.TryParse(cb_address.Text,out address)) { tb_result.Text="invalid address"; return; }
             result=gpib.query(address,cmd);
             if (gpib.error()) tb_result.Text=gpib.error_description();
             else tb_result.Text=result;
@@ -126,7 +126,7 @@ namespace Simple_GPIB_Interface
         private void bt_clear_Click(object sender, EventArgs e) {
             byte address;
 
-            address=Convert.ToByte(cb_address.Text);
+            if (!byte.TryParse(cb_address.Text,out address)) { tb_result.Text="invalid address"; return; }
             tb_result.Text="";
             gpib.device_clear(address);
             tb_result.Text=gpib.error_description();
@@ -137,7 +137,7 @@ namespace Simple_GPIB_Interface
             string result;
             byte address;
 
-            address=Convert.ToByte(cb_address.Text);
+            if (!byte.TryParse(cb_address.Text,out address)) { tb_result.Text="invalid address"; return; }
             tb_result.Text="";
             // The status byte is shown as a decimal number, e.g. 64.
             result=Convert.ToString(gpib.serial_poll(address));
@@ -150,7 +150,7 @@ namespace Simple_GPIB_Interface
             bool state;
             byte address;
 
-            address=Convert.ToByte(cb_address.Text);
+            if (!byte.TryParse(cb_address.Text,out address)) { tb_result.Text="invalid address"; return; }
             tb_result.Text="";
             // SRQ is one shared bus line, so this takes no address.
             state=gpib.srq_asserted();
@@ -204,7 +204,7 @@ namespace Simple_GPIB_Interface
         private void bt_local_Click(object sender, EventArgs e) {
             byte address;
 
-            address=Convert.ToByte(cb_address.Text);
+            if (!byte.TryParse(cb_address.Text,out address)) { tb_result.Text="invalid address"; return; }
             tb_result.Text="";
             gpib.local(address);
             tb_result.Text=gpib.error_description();
@@ -216,7 +216,7 @@ namespace Simple_GPIB_Interface
             byte address;
 
             cmd=cb_command.Text;
-            address=Convert.ToByte(cb_address.Text);
+            if (!byte.TryParse(cb_address.Text,out address)) { tb_result.Text="invalid address"; return; }
             tb_result.Text="";
             // Byte values 48 to 57 are ASCII digits; otherwise the address is padded to two
             // digits, e.g. 5 becomes "05" and 12 stays "12".
