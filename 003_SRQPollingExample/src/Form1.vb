@@ -19,9 +19,12 @@ Public Class Form1
         Dim reading As String
         Dim usrin As String
 
-        ' Items run "1" to "30", so index plus one equals the shown address. For example, index 21
-        ' gives 22.
-        address = Convert.ToByte(cb_address.SelectedIndex + 1)
+        ' The box is editable, so the address is read from its text; text that isn't a whole number
+        ' from 0 to 255 is shown as an invalid address, and nothing is sent.
+        If Not Byte.TryParse(cb_address.Text, address) Then
+            tb_reading.Text = "invalid address"
+            Exit Sub
+        End If
         tb_reading.Text = ""
 
         ' this sets the read timeout to 5 seconds (5000 milliseconds). For how, to see the 681 help file
@@ -64,11 +67,17 @@ Public Class Form1
         ' finishes. Through *ESE 1 and *SRE 32 that bit raises the SRQ.
         Call gpib.write(address, "*OPC")
 
-        ' The only exit is the SRQ line asserting, and it runs on the UI thread, so the form
-        ' cannot repaint until then. Each check adds one to poll_count.
+        ' The loop ends when the SRQ line asserts or after 10 seconds, and it runs on the UI thread,
+        ' so the form cannot repaint until then. Each check adds one to poll_count.
+        Dim waiting As Stopwatch = Stopwatch.StartNew()
         Do While (gpib.srq_asserted = False)
             ' do nothing, just wait for the SRQ
             poll_count = poll_count + 1
+            If waiting.ElapsedMilliseconds > 10000 Then
+                tb_reading.Text = "no SRQ within 10 seconds"
+                tb_poll_count.Text = Convert.ToString(poll_count)
+                Exit Sub
+            End If
         Loop
 
         ' This runs only after the SRQ, so the measurement is done when it is fetched.
