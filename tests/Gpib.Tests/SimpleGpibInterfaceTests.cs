@@ -116,11 +116,11 @@ namespace Gpib.Tests
         public void Srq_shows_whether_the_line_is_asserted()
         {
             Show();
-            Click("bt_SQR");
+            Click("bt_SRQ");
             Assert.Equal("SRQ not asserted", Result);
 
             SendEach(22, "*ESE 1", "*SRE 32", "*OPC");
-            Click("bt_SQR");
+            Click("bt_SRQ");
             Assert.Equal("SRQ asserted", Result);
         }
 

@@ -35,7 +35,7 @@ namespace Simple_GPIB_Interface {
             this.bt_query = new System.Windows.Forms.Button();
             this.bt_clear = new System.Windows.Forms.Button();
             this.bt_POLL = new System.Windows.Forms.Button();
-            this.bt_SQR = new System.Windows.Forms.Button();
+            this.bt_SRQ = new System.Windows.Forms.Button();
             this.cb_read_timeout = new System.Windows.Forms.ComboBox();
             this.label4 = new System.Windows.Forms.Label();
             this.cb_write_timeout = new System.Windows.Forms.ComboBox();
@@ -178,15 +178,15 @@ namespace Simple_GPIB_Interface {
             this.bt_POLL.UseVisualStyleBackColor = true;
             this.bt_POLL.Click += new System.EventHandler(this.bt_POLL_Click);
             // 
-            // bt_SQR
+            // bt_SRQ
             // 
-            this.bt_SQR.Location = new System.Drawing.Point(350, 104);
-            this.bt_SQR.Name = "bt_SQR";
-            this.bt_SQR.Size = new System.Drawing.Size(61, 34);
-            this.bt_SQR.TabIndex = 11;
-            this.bt_SQR.Text = "SRQ";
-            this.bt_SQR.UseVisualStyleBackColor = true;
-            this.bt_SQR.Click += new System.EventHandler(this.bt_SQR_Click);
+            this.bt_SRQ.Location = new System.Drawing.Point(350, 104);
+            this.bt_SRQ.Name = "bt_SRQ";
+            this.bt_SRQ.Size = new System.Drawing.Size(61, 34);
+            this.bt_SRQ.TabIndex = 11;
+            this.bt_SRQ.Text = "SRQ";
+            this.bt_SRQ.UseVisualStyleBackColor = true;
+            this.bt_SRQ.Click += new System.EventHandler(this.bt_SRQ_Click);
             // 
             // cb_read_timeout
             // 
@@ -355,7 +355,7 @@ namespace Simple_GPIB_Interface {
             this.Controls.Add(this.cb_write_timeout);
             this.Controls.Add(this.label4);
             this.Controls.Add(this.cb_read_timeout);
-            this.Controls.Add(this.bt_SQR);
+            this.Controls.Add(this.bt_SRQ);
             this.Controls.Add(this.bt_POLL);
             this.Controls.Add(this.bt_clear);
             this.Controls.Add(this.bt_query);
@@ -389,7 +389,7 @@ namespace Simple_GPIB_Interface {
         private System.Windows.Forms.Button bt_query;
         private System.Windows.Forms.Button bt_clear;
         private System.Windows.Forms.Button bt_POLL;
-        private System.Windows.Forms.Button bt_SQR;
+        private System.Windows.Forms.Button bt_SRQ;
         private System.Windows.Forms.ComboBox cb_read_timeout;
         private System.Windows.Forms.Label label4;
         private System.Windows.Forms.ComboBox cb_write_timeout;

@@ -146,7 +146,7 @@ namespace Simple_GPIB_Interface
             update_status();                            
          }
 
-        private void bt_SQR_Click(object sender, EventArgs e) {
+        private void bt_SRQ_Click(object sender, EventArgs e) {
             bool state;
             byte address;
 
