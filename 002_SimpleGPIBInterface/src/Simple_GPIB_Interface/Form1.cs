@@ -25,10 +25,10 @@ namespace Simple_GPIB_Interface
             cb_write_terminator.SelectedIndex=1; // default line_feed
 
             // Fills 100 entries, 50 to 5000 ms in 50 ms steps, so index 19 is 1000 ms.
-            for (int i=1; i<Convert.ToInt32(c_max_timeout/c_timeout_increment)+1; ++i) {
+            for (int i=1; i<c_max_timeout/c_timeout_increment+1; ++i) {
                 cb_read_timeout.Items.Add(Convert.ToString(c_timeout_increment*i));
             }
-            for (int i=1; i<Convert.ToInt32(c_max_timeout/c_timeout_increment)+1; ++i) {
+            for (int i=1; i<c_max_timeout/c_timeout_increment+1; ++i) {
                 cb_write_timeout.Items.Add(Convert.ToString(c_timeout_increment*i));
             }
 
