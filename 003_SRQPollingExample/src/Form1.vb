@@ -16,8 +16,6 @@ Public Class Form1
 
         Dim address As Byte
         Dim poll_count As Integer = 0
-        Dim reading As String
-        Dim usrin As String
 
         ' The box is editable, so the address is read from its text; text that isn't a whole number
         ' from 0 to 255 is shown as an invalid address, and nothing is sent.
@@ -46,8 +44,7 @@ Public Class Form1
         ' for this instrument it is located on   page 4-2 of the user guide.
         Call gpib.write(address, "*SRE 32")
 
-        usrin = "*OPC?"
-        reading = gpib.query(address, usrin) ' query must be used to set the operation complete (this is similar to
+        Call gpib.query(address, "*OPC?") ' query must be used to set the operation complete (this is similar to
         ' the *OPC which does not require a response). By setting operation complete bit 0 of the standard event status
         ' register, the standard event status register will be determined by the standard event status mask *ESE 1. And
         ' if it determined that the standard event status register is logically true, then the MSS/RQS
